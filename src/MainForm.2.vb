@@ -81,8 +81,8 @@ Partial Public Class MainForm
 
     Private Sub ValidateSerialOnOk(ByVal sender As Object, ByVal e As EventArgs)
         Try
-            AppState.StatusText = _serialDialog.TextBoxSerial.Text
-            If Not String.IsNullOrEmpty(AppState.StatusText) Then
+            AppState.SerialKeyText = _serialDialog.TextBoxSerial.Text
+            If Not String.IsNullOrEmpty(AppState.SerialKeyText) Then
                 Settings2.RaiseRefreshed()
 
                 ' RaiseCompleted needs both SerialId and SerialPs to be non-empty. Because And
@@ -91,9 +91,9 @@ Partial Public Class MainForm
                     Settings2.RaiseCompleted()
                 End If
 
-                ' Success needs RandomBuffer to be exactly 7 long. Any other length returns
+                ' Success needs UnlockToken to be exactly 7 long. Any other length returns
                 ' without a message and leaves the dialog open.
-                If AppState.RandomBuffer.Length = 7 Then
+                If AppState.UnlockToken.Length = 7 Then
                     Messages.ShowMessage(Settings2.GetMessageText(777), MessageBoxIcon.Information)
                 Else
                     Exit Sub
@@ -313,9 +313,9 @@ Partial Public Class MainForm
             Settings.CursorCheckTime = CInt(TextBoxCursorCheckTime.Text)
 
             '設定の保存
-            Settings2.CopySettings(Settings, BackupSettings)
+            Settings2.CopySettings(Settings, CurrentSettings)
 
-            If Not ApplySettings(BackupSettings, True) Then
+            If Not ApplySettings(CurrentSettings, True) Then
                 Exit Sub
             End If
             AppState.IsActive = False
@@ -328,10 +328,10 @@ Partial Public Class MainForm
     Private Sub CancelAndHide(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonCancel.Click
         Try
             '設定の復元
-            Settings2.CopySettings(BackupSettings, Settings)
+            Settings2.CopySettings(CurrentSettings, Settings)
 
             '元に戻す
-            ApplySettings(BackupSettings, False)
+            ApplySettings(CurrentSettings, False)
         Catch ex As Exception
         Finally
             ' The form hides and the popup repaints even if the restore throws.

@@ -344,7 +344,7 @@ Partial Public Class MainForm
             ' The start position is stored before the timer starts, so the first tick already has
             ' it.
             Me.AppState.CursorStartPosition = MousePosition
-            Me.AppState.CursorMoveStarted = True
+            Me.AppState.IsPaused = True
             Me.TimerRegular.Start()
 
         Catch ex As Exception
@@ -364,7 +364,10 @@ Partial Public Class MainForm
 
     End Sub
 
-
+    Private Sub SetupSerialDialog()
+        Me._serialDialog.Icon = ImageResources.Normal
+        Me._serialDialog.Text = Me.Text
+    End Sub
 
 
     Private Sub InitializeToolTips()

@@ -129,7 +129,7 @@ Partial Public Class MainForm
             ' The running process counts itself, so more than one process with this name means
             ' another copy is already open.
             If Process.GetProcessesByName(Process.GetCurrentProcess().ProcessName).Length > 1 Then
-                Messages.infoMessageBoxShow("二重起動できません。", MessageBoxIcon.Error)
+                Messages.ShowMessage("二重起動できません。", MessageBoxIcon.Error)
                 ' End stops the whole process here, so nothing below runs for a second copy.
                 Me.Close()
                 End
@@ -177,7 +177,7 @@ Partial Public Class MainForm
             ' If the saved settings cannot be read, a warning is shown and the defaults stay in
             ' CurrentSettings.
             If Not Messages.act_Open_SecretNumberFromRegistory(AppState.SettingsPath, serialIDStr, True) Then
-                Messages.infoMessageBoxShow(Settings2.GetMessageText(301), MessageBoxIcon.Warning)
+                Messages.ShowMessage(Settings2.GetMessageText(301), MessageBoxIcon.Warning)
             Else
                 Settings2.CopySettings(Settings2.DeserializeSettings(serialIDStr), CurrentSettings)
             End If
@@ -195,7 +195,7 @@ Partial Public Class MainForm
             Settings2.RaiseCompleted()
             Exit Try
         Catch ex As Exception
-            Messages.infoMessageBoxShow(Settings2.GetMessageText(303), MessageBoxIcon.Error)
+            Messages.ShowMessage(Settings2.GetMessageText(303), MessageBoxIcon.Error)
         Finally
             _isStarting = False
         End Try

@@ -1,0 +1,5 @@
+Public Class SerialInputForm
+    Sub New()
+        InitializeComponent()
+    End Sub
+End Class
