@@ -70,7 +70,8 @@ Public Class CursorAssistant
     End Sub
 
     Public Sub InitializeState(ByRef state As RuntimeState)
-        Dim iniPath As String = Path.Combine(Application.StartupPath, Application.ProductName & ".ini")
+        ' The settings file sits beside the executable: CursorAssist.ini.
+        Dim iniPath As String = Path.ChangeExtension(GetType(CursorAssistant).Assembly.Location, ".ini")
         state = New RuntimeState With {
             .SettingsPath = iniPath, .IniFilePath = iniPath,
             .StepX = 4, .StepY = 5, .PhaseX = 6, .OffsetX = 7, .OffsetY = 8, .LagTicks = 9,
