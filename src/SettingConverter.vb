@@ -1,5 +1,3 @@
-Imports System.Runtime.InteropServices
-
 ''' <summary>
 ''' Key texts and click keys, and the Windows input calls that press the mouse buttons.
 ''' </summary>
@@ -21,7 +19,6 @@ Public Module SettingConverter
     ''' <summary>
     ''' The Win32 INPUT record for mouse input.
     ''' </summary>
-    <StructLayout(LayoutKind.Sequential)>
     Public Structure InputRecord
         Public type As Integer
         Public I As InputUnion
