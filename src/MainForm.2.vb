@@ -46,12 +46,12 @@ Partial Public Class MainForm
                 End If
             Else
                 '現在のフォーム座標を登録します 
-                AppState.Origin.X = Control.MousePosition.X
-                AppState.Origin.Y = Control.MousePosition.Y
+                AppState.Origin.X = _popup.Location.X
+                AppState.Origin.Y = _popup.Location.Y
 
                 '設定を保存
-                Settings.IconPointX = Control.MousePosition.X
-                Settings.IconPointY = Control.MousePosition.Y
+                Settings.IconPointX = _popup.Location.X
+                Settings.IconPointY = _popup.Location.Y
 
             End If
         Catch ex As Exception
@@ -304,7 +304,7 @@ Partial Public Class MainForm
             ElseIf Not IsNumeric(TextBoxCursorCheckTime.Text) Then
                 Messages.ShowMessage(Settings2.GetMessageText(205), MessageBoxIcon.Error)
                 Exit Sub
-            ElseIf CInt(TextBoxCursorCheckTime.Text) < 1 Then
+            ElseIf CDbl(TextBoxCursorCheckTime.Text) > Integer.MaxValue OrElse CInt(TextBoxCursorCheckTime.Text) < 1 Then
                 Messages.ShowMessage(Settings2.GetMessageText(205), MessageBoxIcon.Error)
                 Exit Sub
             End If

@@ -49,6 +49,7 @@ Public Class RunTests
             moved = RunButton.Location
             Assert.NotEqual(New Point(0, 0), moved)
             Assert.False(form.TimerRegular.Enabled)
+            Assert.Equal(moved, form.AppState.Origin)
             RightClickRunButton()
             Assert.Empty(Boxes(AddressOf form.ButtonOK.PerformClick))
             Assert.Contains($"IconPointX={moved.X}", File.ReadAllLines(SettingsPath))
