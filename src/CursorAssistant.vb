@@ -27,9 +27,8 @@ Public Class CursorAssistant
         Public IniFilePath As String
         Public LastButton As MouseButtons
         Public Origin As Point
-        ' Hotkey ids: SpeedX start/stop, SpeedY and PhaseY the click keys, the rest their
-        ' Alt, Shift and Ctrl variants.
-        Public SpeedX, SpeedY, StepX, StepY, PhaseX, PhaseY, OffsetX, OffsetY, LagTicks As Integer
+        ' Hotkey ids of the start/stop key, the click keys and the click keys with Alt, Shift or Ctrl.
+        Public StartStopHotKeyId, LeftClickHotKeyId, LeftClickAltHotKeyId, LeftClickShiftHotKeyId, LeftClickCtrlHotKeyId, RightClickHotKeyId, RightClickAltHotKeyId, RightClickShiftHotKeyId, RightClickCtrlHotKeyId As Integer
         Public IsActive As Boolean
         Public IsPaused As Boolean
         Public StatusText As String
@@ -74,7 +73,7 @@ Public Class CursorAssistant
         Dim iniPath As String = Path.ChangeExtension(GetType(CursorAssistant).Assembly.Location, ".ini")
         state = New RuntimeState With {
             .SettingsPath = iniPath, .IniFilePath = iniPath,
-            .StepX = 4, .StepY = 5, .PhaseX = 6, .OffsetX = 7, .OffsetY = 8, .LagTicks = 9,
+            .LeftClickAltHotKeyId = 4, .LeftClickShiftHotKeyId = 5, .LeftClickCtrlHotKeyId = 6, .RightClickAltHotKeyId = 7, .RightClickShiftHotKeyId = 8, .RightClickCtrlHotKeyId = 9,
             .StatusText = "", .SerialKeyText = "", .UnlockToken = New Byte(0) {}}
     End Sub
 

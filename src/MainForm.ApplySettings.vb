@@ -76,8 +76,8 @@ Partial Public Class MainForm
             ' register the shortcut key
             If settings.ShortCutKeyEnabled And Not String.IsNullOrEmpty(settings.ShortCutKey) Then
                 ' Hotkey ids are 1 for the main key, 2 for left click and 3 for right click.
-                AppState.SpeedX = 1
-                If Not Messages.RegisterHotKey(AppState.SpeedX, settings.ShortCutKey) Then
+                AppState.StartStopHotKeyId = 1
+                If Not Messages.RegisterHotKey(AppState.StartStopHotKeyId, settings.ShortCutKey) Then
                     Messages.ShowMessage(Settings2.GetMessageText(203) & Environment.NewLine & settings.ShortCutKey, MessageBoxIcon.Error)
                 End If
             End If
@@ -85,20 +85,20 @@ Partial Public Class MainForm
             ' register the left click key
             sx = ""
             If settings.ShortCutKeyEnabled And Not String.IsNullOrEmpty(settings.ShortCutLeftClickKey) Then
-                AppState.SpeedY = 2
-                If Not Messages.RegisterHotKey(AppState.SpeedY, settings.ShortCutLeftClickKey) Then
+                AppState.LeftClickHotKeyId = 2
+                If Not Messages.RegisterHotKey(AppState.LeftClickHotKeyId, settings.ShortCutLeftClickKey) Then
                     Messages.ShowMessage(Settings2.GetMessageText(203) & Environment.NewLine & settings.ShortCutLeftClickKey, MessageBoxIcon.Error)
                 Else
                     ' The hook flag is set once the plain key registers, even if the Alt, Shift or
                     ' Ctrl variants then fail. The failed variants go into one message.
                     keyHooked(0) = True
-                    If Not Messages.RegisterHotKey(AppState.StepX, settings.ShortCutLeftClickKey & "[Alt]") Then
+                    If Not Messages.RegisterHotKey(AppState.LeftClickAltHotKeyId, settings.ShortCutLeftClickKey & "[Alt]") Then
                         sx = settings.ShortCutLeftClickKey & "[Alt]" & Environment.NewLine
                     End If
-                    If Not Messages.RegisterHotKey(AppState.StepY, settings.ShortCutLeftClickKey & "[Shift]") Then
+                    If Not Messages.RegisterHotKey(AppState.LeftClickShiftHotKeyId, settings.ShortCutLeftClickKey & "[Shift]") Then
                         sx = sx & settings.ShortCutLeftClickKey & "[Shift]" & Environment.NewLine
                     End If
-                    If Not Messages.RegisterHotKey(AppState.PhaseX, settings.ShortCutLeftClickKey & "[Ctrl]") Then
+                    If Not Messages.RegisterHotKey(AppState.LeftClickCtrlHotKeyId, settings.ShortCutLeftClickKey & "[Ctrl]") Then
                         sx = sx & settings.ShortCutLeftClickKey & "[Ctrl]" & Environment.NewLine
                     End If
                     If Not String.IsNullOrEmpty(sx) Then
@@ -112,18 +112,18 @@ Partial Public Class MainForm
             ' register the right click key
             sx = ""
             If settings.ShortCutKeyEnabled And Not String.IsNullOrEmpty(settings.ShortCutRightClickKey) Then
-                AppState.PhaseY = 3
-                If Not Messages.RegisterHotKey(AppState.PhaseY, settings.ShortCutRightClickKey) Then
+                AppState.RightClickHotKeyId = 3
+                If Not Messages.RegisterHotKey(AppState.RightClickHotKeyId, settings.ShortCutRightClickKey) Then
                     Messages.ShowMessage(Settings2.GetMessageText(203) & Environment.NewLine & settings.ShortCutRightClickKey, MessageBoxIcon.Error)
                 Else
                     keyHooked(1) = True
-                    If Not Messages.RegisterHotKey(AppState.OffsetX, settings.ShortCutRightClickKey & "[Alt]") Then
+                    If Not Messages.RegisterHotKey(AppState.RightClickAltHotKeyId, settings.ShortCutRightClickKey & "[Alt]") Then
                         sx = settings.ShortCutRightClickKey & "[Alt]" & Environment.NewLine
                     End If
-                    If Not Messages.RegisterHotKey(AppState.OffsetY, settings.ShortCutRightClickKey & "[Shift]") Then
+                    If Not Messages.RegisterHotKey(AppState.RightClickShiftHotKeyId, settings.ShortCutRightClickKey & "[Shift]") Then
                         sx = sx & settings.ShortCutRightClickKey & "[Shift]" & Environment.NewLine
                     End If
-                    If Not Messages.RegisterHotKey(AppState.LagTicks, settings.ShortCutRightClickKey & "[Ctrl]") Then
+                    If Not Messages.RegisterHotKey(AppState.RightClickCtrlHotKeyId, settings.ShortCutRightClickKey & "[Ctrl]") Then
                         sx = sx & settings.ShortCutRightClickKey & "[Ctrl]" & Environment.NewLine
                     End If
                     If Not String.IsNullOrEmpty(sx) Then

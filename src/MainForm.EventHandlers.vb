@@ -395,13 +395,13 @@ Partial Public Class MainForm
 
     'ホットキー用
     Protected Overrides Sub WndProc(ByRef m As Message)
-        ' WParam carries the id a hotkey was registered under. Only the id held in AppState.SpeedX
-        ' toggles running; the SpeedY and PhaseY ids are matched but do nothing here.
+        ' WParam carries the id a hotkey was registered under. Only the start/stop key's id toggles
+        ' running; the click keys' ids are matched but do nothing here.
         ' MyBase.WndProc is still called for every message, hotkeys included.
         Const WM_HOTKEY As Integer = &H312 '// ホットキー検出
         If m.Msg = WM_HOTKEY Then
 
-            If m.WParam.ToInt64 = AppState.SpeedX Then
+            If m.WParam.ToInt64 = AppState.StartStopHotKeyId Then
                 If AppState.IsPaused Then
                     _popup.ButtonRun.BackgroundImage = ImageResources.Normal.ToBitmap
                     AppState.IsPaused = False
@@ -409,8 +409,8 @@ Partial Public Class MainForm
                 Else
                     StartCursorTimer()
                 End If
-            ElseIf m.WParam.ToInt64 = AppState.SpeedY Then
-            ElseIf m.WParam.ToInt64 = AppState.PhaseY Then
+            ElseIf m.WParam.ToInt64 = AppState.LeftClickHotKeyId Then
+            ElseIf m.WParam.ToInt64 = AppState.RightClickHotKeyId Then
             End If
         End If
         MyBase.WndProc(m)

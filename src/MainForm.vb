@@ -235,15 +235,15 @@ Partial Public Class MainForm
                 AppState.Origin.X = _popup.Location.X
                 AppState.Origin.Y = _popup.Location.Y
             ElseIf Control.MouseButtons = MouseButtons.Right Then
-                Messages.ResetValue(AppState.SpeedX)
-                Messages.ResetValue(AppState.SpeedY)
-                Messages.ResetValue(AppState.StepX)
-                Messages.ResetValue(AppState.StepY)
-                Messages.ResetValue(AppState.PhaseX)
-                Messages.ResetValue(AppState.PhaseY)
-                Messages.ResetValue(AppState.OffsetX)
-                Messages.ResetValue(AppState.OffsetY)
-                Messages.ResetValue(AppState.LagTicks)
+                Messages.ResetValue(AppState.StartStopHotKeyId)
+                Messages.ResetValue(AppState.LeftClickHotKeyId)
+                Messages.ResetValue(AppState.LeftClickAltHotKeyId)
+                Messages.ResetValue(AppState.LeftClickShiftHotKeyId)
+                Messages.ResetValue(AppState.LeftClickCtrlHotKeyId)
+                Messages.ResetValue(AppState.RightClickHotKeyId)
+                Messages.ResetValue(AppState.RightClickAltHotKeyId)
+                Messages.ResetValue(AppState.RightClickShiftHotKeyId)
+                Messages.ResetValue(AppState.RightClickCtrlHotKeyId)
                 KeyboardHooker1.Uninstall()
                 ' The controls are refilled from CurrentSettings.
                 ApplySettingsToControls(CurrentSettings)
