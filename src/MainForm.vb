@@ -118,7 +118,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub OnFormLoad(sender As Object, e As EventArgs) Handles MyBase.Load
-        Dim serialIDStr As New Dictionary(Of String, String)
+        Dim configValues As New Dictionary(Of String, String)
         Try
             ' Messages must exist before the duplicate check, which reports through it.
             Messages = New Notifier(CType(Me, MainForm))
@@ -176,10 +176,10 @@ Partial Public Class MainForm
 
             ' If the saved settings cannot be read, a warning is shown and the defaults stay in
             ' CurrentSettings.
-            If Not Messages.act_Open_SecretNumberFromRegistory(AppState.SettingsPath, serialIDStr, True) Then
+            If Not Messages.ReadConfigFile(AppState.SettingsPath, configValues, True) Then
                 Messages.ShowMessage(Settings2.GetMessageText(301), MessageBoxIcon.Warning)
             Else
-                Settings2.CopySettings(Settings2.DeserializeSettings(serialIDStr), CurrentSettings)
+                Settings2.CopySettings(Settings2.DeserializeSettings(configValues), CurrentSettings)
             End If
 
             ' Settings is filled from CurrentSettings, so both hold the same values after loading.
@@ -235,15 +235,15 @@ Partial Public Class MainForm
                 AppState.Origin.X = _popup.Location.X
                 AppState.Origin.Y = _popup.Location.Y
             ElseIf Control.MouseButtons = MouseButtons.Right Then
-                Messages.ResetValue(AppState.StartStopHotKeyId)
-                Messages.ResetValue(AppState.LeftClickHotKeyId)
-                Messages.ResetValue(AppState.LeftClickAltHotKeyId)
-                Messages.ResetValue(AppState.LeftClickShiftHotKeyId)
-                Messages.ResetValue(AppState.LeftClickCtrlHotKeyId)
-                Messages.ResetValue(AppState.RightClickHotKeyId)
-                Messages.ResetValue(AppState.RightClickAltHotKeyId)
-                Messages.ResetValue(AppState.RightClickShiftHotKeyId)
-                Messages.ResetValue(AppState.RightClickCtrlHotKeyId)
+                Messages.UnregisterHotKey(AppState.StartStopHotKeyId)
+                Messages.UnregisterHotKey(AppState.LeftClickHotKeyId)
+                Messages.UnregisterHotKey(AppState.LeftClickAltHotKeyId)
+                Messages.UnregisterHotKey(AppState.LeftClickShiftHotKeyId)
+                Messages.UnregisterHotKey(AppState.LeftClickCtrlHotKeyId)
+                Messages.UnregisterHotKey(AppState.RightClickHotKeyId)
+                Messages.UnregisterHotKey(AppState.RightClickAltHotKeyId)
+                Messages.UnregisterHotKey(AppState.RightClickShiftHotKeyId)
+                Messages.UnregisterHotKey(AppState.RightClickCtrlHotKeyId)
                 KeyboardHooker1.Uninstall()
                 ' The controls are refilled from CurrentSettings.
                 ApplySettingsToControls(CurrentSettings)

@@ -32,7 +32,7 @@ Public Class Notifier
     ''' Reads the Name=Value lines of the settings file into values. With ignoreMissing a
     ''' missing file reads as empty; False when the file can't be read.
     ''' </summary>
-    Public Function act_Open_SecretNumberFromRegistory(path As String, values As Dictionary(Of String, String), ignoreMissing As Boolean) As Boolean
+    Public Function ReadConfigFile(path As String, values As Dictionary(Of String, String), ignoreMissing As Boolean) As Boolean
         Try
             If ignoreMissing AndAlso Not File.Exists(path) Then
                 Return True
@@ -53,7 +53,7 @@ Public Class Notifier
     ''' Reads the key file the way the settings file is read; its values stay encrypted.
     ''' </summary>
     Public Function LoadEncryptIniFile(path As String, values As Dictionary(Of String, String), ignoreMissing As Boolean) As Boolean
-        Return act_Open_SecretNumberFromRegistory(path, values, ignoreMissing)
+        Return ReadConfigFile(path, values, ignoreMissing)
     End Function
 
     Public Function WriteConfigFile(path As String, values As Dictionary(Of String, String)) As Boolean
@@ -105,7 +105,7 @@ Public Class Notifier
         End Try
     End Function
 
-    Public Sub ResetValue(id As Integer)
+    Public Sub UnregisterHotKey(id As Integer)
         UnregisterHotKeyApi(_owner.Handle, id)
     End Sub
 

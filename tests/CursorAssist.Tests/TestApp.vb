@@ -47,7 +47,7 @@ Friend Module TestApp
     Friend Sub CloseApp(form As MainForm)
         form.TimerRegular.Stop()
         For id As Integer = 1 To 9
-            form.Messages.ResetValue(id)
+            form.Messages.UnregisterHotKey(id)
         Next
         For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
             open.Close()
