@@ -30,10 +30,8 @@ Public Class CursorAssistant
         ' Hotkey ids of the start/stop key, the click keys and the click keys with Alt, Shift or Ctrl.
         Public StartStopHotKeyId, LeftClickHotKeyId, LeftClickAltHotKeyId, LeftClickShiftHotKeyId, LeftClickCtrlHotKeyId, RightClickHotKeyId, RightClickAltHotKeyId, RightClickShiftHotKeyId, RightClickCtrlHotKeyId As Integer
         Public IsActive As Boolean
-        Public IsPaused As Boolean
-        Public StatusText As String
+        Public IsRunning As Boolean
         Public SerialKeyText As String
-        Public RandomBuffer As Byte()
         Public UnlockToken As Byte()
         Public MinBounds As Point
         Public MaxBounds As Point
@@ -44,7 +42,6 @@ Public Class CursorAssistant
         Public LeftClickKeyCode As UShort
         Public RightClickKeyCode As UShort
         Public CursorStartPosition As Point
-        Public CursorMoveStarted As Boolean
         Public IsDragging As Boolean
         Public IsInitialized As Boolean
     End Class
@@ -74,7 +71,7 @@ Public Class CursorAssistant
         state = New RuntimeState With {
             .SettingsPath = iniPath, .IniFilePath = iniPath,
             .LeftClickAltHotKeyId = 4, .LeftClickShiftHotKeyId = 5, .LeftClickCtrlHotKeyId = 6, .RightClickAltHotKeyId = 7, .RightClickShiftHotKeyId = 8, .RightClickCtrlHotKeyId = 9,
-            .StatusText = "", .SerialKeyText = "", .UnlockToken = New Byte(0) {}}
+            .SerialKeyText = "", .UnlockToken = New Byte(0) {}}
     End Sub
 
     Public Sub CopySettings(source As AppSettings, ByRef target As AppSettings)

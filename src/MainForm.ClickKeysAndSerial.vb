@@ -344,7 +344,7 @@ Partial Public Class MainForm
             ' The start position is stored before the timer starts, so the first tick already has
             ' it.
             Me.AppState.CursorStartPosition = MousePosition
-            Me.AppState.IsPaused = True
+            Me.AppState.IsRunning = True
             Me.TimerRegular.Start()
 
         Catch ex As Exception

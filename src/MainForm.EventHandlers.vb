@@ -3,8 +3,6 @@ Imports System.Text.RegularExpressions
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
-    Friend BackupSettings As CursorAssistant.AppSettings
-
     Private Sub MoveRunWindowOnDrag(ByVal sender As Object, ByVal e As EventArgs)
         Static posX As Integer
         Static posY As Integer
@@ -33,12 +31,12 @@ Partial Public Class MainForm
                 _popup.Location = New Point(AppState.Origin.X, AppState.Origin.Y)
 
                 If AppState.LastButton = MouseButtons.Left And AppState.IsActive = False Then
-                    ' When IsPaused is True, this branch resets the image, clears the flag and
+                    ' When IsRunning is True, this branch resets the image, clears the flag and
                     ' stops the timer. Otherwise the timer is started. The space key and the
                     ' hotkey use the same logic.
-                    If AppState.IsPaused Then
+                    If AppState.IsRunning Then
                         _popup.ButtonRun.BackgroundImage = ImageResources.Normal.ToBitmap
-                        AppState.IsPaused = False
+                        AppState.IsRunning = False
                         TimerRegular.Stop()
                     Else
                         StartCursorTimer()
@@ -67,9 +65,9 @@ Partial Public Class MainForm
         Try
             ' Space on the focused run button toggles running the same way a click does.
             If e.KeyChar = Space(1) Then
-                If AppState.IsPaused Then
+                If AppState.IsRunning Then
                     _popup.ButtonRun.BackgroundImage = ImageResources.Normal.ToBitmap
-                    AppState.IsPaused = False
+                    AppState.IsRunning = False
                     TimerRegular.Stop()
                 Else
                     StartCursorTimer()
@@ -402,9 +400,9 @@ Partial Public Class MainForm
         If m.Msg = WM_HOTKEY Then
 
             If m.WParam.ToInt64 = AppState.StartStopHotKeyId Then
-                If AppState.IsPaused Then
+                If AppState.IsRunning Then
                     _popup.ButtonRun.BackgroundImage = ImageResources.Normal.ToBitmap
-                    AppState.IsPaused = False
+                    AppState.IsRunning = False
                     TimerRegular.Stop()
                 Else
                     StartCursorTimer()

@@ -32,7 +32,7 @@ Public Class RunTests
         Dim form = StartApp("AutoRunEnabled=True")
         Try
             Assert.True(form.TimerRegular.Enabled)
-            Assert.True(form.AppState.IsPaused)
+            Assert.True(form.AppState.IsRunning)
         Finally
             CloseApp(form)
         End Try
