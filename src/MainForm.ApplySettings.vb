@@ -53,7 +53,7 @@ Partial Public Class MainForm
                 ' are applied after launch.
                 If settings.StartUpEnabled Then
                     If Not Messages.CreateStartupShortcut("") Then
-                        Messages.ShowMessage(Settings2.GetMessageText(MessageBaseId),
+                        Messages.ShowMessage(Assistant.GetMessageText(MessageBaseId),
                                              MessageBoxIcon.Error)
                     End If
                 Else
@@ -66,7 +66,7 @@ Partial Public Class MainForm
                     End Try
 
                     If File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.Startup) & "\" & Application.ProductName & ".lnk") Then
-                        Messages.ShowMessage(Settings2.GetMessageText(206),
+                        Messages.ShowMessage(Assistant.GetMessageText(206),
                                              MessageBoxIcon.Error)
                     End If
                 End If
@@ -78,7 +78,7 @@ Partial Public Class MainForm
                 ' Hotkey ids are 1 for the main key, 2 for left click and 3 for right click.
                 AppState.StartStopHotKeyId = 1
                 If Not Messages.RegisterHotKey(AppState.StartStopHotKeyId, settings.ShortCutKey) Then
-                    Messages.ShowMessage(Settings2.GetMessageText(203) & Environment.NewLine & settings.ShortCutKey, MessageBoxIcon.Error)
+                    Messages.ShowMessage(Assistant.GetMessageText(203) & Environment.NewLine & settings.ShortCutKey, MessageBoxIcon.Error)
                 End If
             End If
 
@@ -87,7 +87,7 @@ Partial Public Class MainForm
             If settings.ShortCutKeyEnabled And Not String.IsNullOrEmpty(settings.ShortCutLeftClickKey) Then
                 AppState.LeftClickHotKeyId = 2
                 If Not Messages.RegisterHotKey(AppState.LeftClickHotKeyId, settings.ShortCutLeftClickKey) Then
-                    Messages.ShowMessage(Settings2.GetMessageText(203) & Environment.NewLine & settings.ShortCutLeftClickKey, MessageBoxIcon.Error)
+                    Messages.ShowMessage(Assistant.GetMessageText(203) & Environment.NewLine & settings.ShortCutLeftClickKey, MessageBoxIcon.Error)
                 Else
                     ' The hook flag is set once the plain key registers, even if the Alt, Shift or
                     ' Ctrl variants then fail. The failed variants go into one message.
@@ -102,7 +102,7 @@ Partial Public Class MainForm
                         sx = sx & settings.ShortCutLeftClickKey & "[Ctrl]" & Environment.NewLine
                     End If
                     If Not String.IsNullOrEmpty(sx) Then
-                        Messages.ShowMessage(Settings2.GetMessageText(203) & Environment.NewLine & sx, MessageBoxIcon.Error)
+                        Messages.ShowMessage(Assistant.GetMessageText(203) & Environment.NewLine & sx, MessageBoxIcon.Error)
                     End If
                 End If
             Else
@@ -114,7 +114,7 @@ Partial Public Class MainForm
             If settings.ShortCutKeyEnabled And Not String.IsNullOrEmpty(settings.ShortCutRightClickKey) Then
                 AppState.RightClickHotKeyId = 3
                 If Not Messages.RegisterHotKey(AppState.RightClickHotKeyId, settings.ShortCutRightClickKey) Then
-                    Messages.ShowMessage(Settings2.GetMessageText(203) & Environment.NewLine & settings.ShortCutRightClickKey, MessageBoxIcon.Error)
+                    Messages.ShowMessage(Assistant.GetMessageText(203) & Environment.NewLine & settings.ShortCutRightClickKey, MessageBoxIcon.Error)
                 Else
                     keyHooked(1) = True
                     If Not Messages.RegisterHotKey(AppState.RightClickAltHotKeyId, settings.ShortCutRightClickKey & "[Alt]") Then
@@ -127,7 +127,7 @@ Partial Public Class MainForm
                         sx = sx & settings.ShortCutRightClickKey & "[Ctrl]" & Environment.NewLine
                     End If
                     If Not String.IsNullOrEmpty(sx) Then
-                        Messages.ShowMessage(Settings2.GetMessageText(203) & Environment.NewLine & sx, MessageBoxIcon.Error)
+                        Messages.ShowMessage(Assistant.GetMessageText(203) & Environment.NewLine & sx, MessageBoxIcon.Error)
                     End If
                 End If
             Else
@@ -183,10 +183,10 @@ Partial Public Class MainForm
 
             ' save the config values
             If saveConfig Then
-                configValues = Settings2.SerializeSettings(settings)
+                configValues = Assistant.SerializeSettings(settings)
                 If Not Messages.WriteConfigFile(AppState.SettingsPath,
                                                 configValues) Then
-                    Messages.ShowMessage(Settings2.GetMessageText(300),
+                    Messages.ShowMessage(Assistant.GetMessageText(300),
                                          MessageBoxIcon.Error)
                 End If
             End If

@@ -176,7 +176,7 @@ Partial Public Class MainForm
         Catch ex As Exception
             Settings.SerialId = ""
             Settings.SerialPs = ""
-            Messages.SetStatusMessage(Settings2.GetMessageText(302), MessageBoxIcon.Exclamation)
+            Messages.SetStatusMessage(Assistant.GetMessageText(302), MessageBoxIcon.Exclamation)
         End Try
     End Sub
 
@@ -382,29 +382,29 @@ Partial Public Class MainForm
             Me.ToolTipHelp.ReshowDelay = 700
             Me.ToolTipHelp.AutoPopDelay = 12000
 
-            Me.ToolTipHelp.SetToolTip(Me.CheckBoxStartup, Settings2.GetMessageText(100))
-            Me.ToolTipHelp.SetToolTip(Me.CheckBoxAutoRun, Settings2.GetMessageText(101))
+            Me.ToolTipHelp.SetToolTip(Me.CheckBoxStartup, Assistant.GetMessageText(100))
+            Me.ToolTipHelp.SetToolTip(Me.CheckBoxAutoRun, Assistant.GetMessageText(101))
 
 
-            Me.ToolTipHelp.SetToolTip(Me.CheckBoxShortCutKeyFlg, Settings2.GetMessageText(102))
-            Me.ToolTipHelp.SetToolTip(Me.TextBoxShortCutKey, Settings2.GetMessageText(103))
+            Me.ToolTipHelp.SetToolTip(Me.CheckBoxShortCutKeyFlg, Assistant.GetMessageText(102))
+            Me.ToolTipHelp.SetToolTip(Me.TextBoxShortCutKey, Assistant.GetMessageText(103))
             ' Both click-key boxes share help text 115.
-            Me.ToolTipHelp.SetToolTip(Me.TextBoxShortCutLeftClickKey, Settings2.GetMessageText(115))
-            Me.ToolTipHelp.SetToolTip(Me.TextBoxShortCutRightClickKey, Settings2.GetMessageText(115))
-            Me.ToolTipHelp.SetToolTip(Me.TextBoxCursorCheckTime, Settings2.GetMessageText(104))
+            Me.ToolTipHelp.SetToolTip(Me.TextBoxShortCutLeftClickKey, Assistant.GetMessageText(115))
+            Me.ToolTipHelp.SetToolTip(Me.TextBoxShortCutRightClickKey, Assistant.GetMessageText(115))
+            Me.ToolTipHelp.SetToolTip(Me.TextBoxCursorCheckTime, Assistant.GetMessageText(104))
 
-            Me.ToolTipHelp.SetToolTip(Me.CheckBoxToranzamuCursorFlg, Settings2.GetMessageText(105))
+            Me.ToolTipHelp.SetToolTip(Me.CheckBoxToranzamuCursorFlg, Assistant.GetMessageText(105))
 
-            Me.ToolTipHelp.SetToolTip(Me.RadioButtonUe, Settings2.GetMessageText(106))
-            Me.ToolTipHelp.SetToolTip(Me.RadioButtonSita, Settings2.GetMessageText(107))
-            Me.ToolTipHelp.SetToolTip(Me.RadioButtonHidari, Settings2.GetMessageText(108))
-            Me.ToolTipHelp.SetToolTip(Me.RadioButtonMigi, Settings2.GetMessageText(109))
-            Me.ToolTipHelp.SetToolTip(Me.RadioButtonReverse, Settings2.GetMessageText(114))
+            Me.ToolTipHelp.SetToolTip(Me.RadioButtonUe, Assistant.GetMessageText(106))
+            Me.ToolTipHelp.SetToolTip(Me.RadioButtonSita, Assistant.GetMessageText(107))
+            Me.ToolTipHelp.SetToolTip(Me.RadioButtonHidari, Assistant.GetMessageText(108))
+            Me.ToolTipHelp.SetToolTip(Me.RadioButtonMigi, Assistant.GetMessageText(109))
+            Me.ToolTipHelp.SetToolTip(Me.RadioButtonReverse, Assistant.GetMessageText(114))
 
-            Me.ToolTipHelp.SetToolTip(Me.ButtonOK, Settings2.GetMessageText(110))
-            Me.ToolTipHelp.SetToolTip(Me.ButtonCancel, Settings2.GetMessageText(111))
-            Me.ToolTipHelp.SetToolTip(Me.ButtonExit, Settings2.GetMessageText(112))
-            Me.ToolTipHelp.SetToolTip(Me.ButtonRegist, Settings2.GetMessageText(113))
+            Me.ToolTipHelp.SetToolTip(Me.ButtonOK, Assistant.GetMessageText(110))
+            Me.ToolTipHelp.SetToolTip(Me.ButtonCancel, Assistant.GetMessageText(111))
+            Me.ToolTipHelp.SetToolTip(Me.ButtonExit, Assistant.GetMessageText(112))
+            Me.ToolTipHelp.SetToolTip(Me.ButtonRegist, Assistant.GetMessageText(113))
 
             Return
         Catch ex As Exception

@@ -81,23 +81,23 @@ Partial Public Class MainForm
         Try
             AppState.SerialKeyText = _serialDialog.TextBoxSerial.Text
             If Not String.IsNullOrEmpty(AppState.SerialKeyText) Then
-                Settings2.RaiseRefreshed()
+                Assistant.RaiseRefreshed()
 
                 ' RaiseCompleted needs both SerialId and SerialPs to be non-empty. Because And
                 ' does not short-circuit, both are always evaluated.
                 If Not String.IsNullOrEmpty(Settings.SerialId) And Not String.IsNullOrEmpty(Settings.SerialPs) Then
-                    Settings2.RaiseCompleted()
+                    Assistant.RaiseCompleted()
                 End If
 
                 ' Success needs UnlockToken to be exactly 7 long. Any other length returns
                 ' without a message and leaves the dialog open.
                 If AppState.UnlockToken.Length = 7 Then
-                    Messages.ShowMessage(Settings2.GetMessageText(777), MessageBoxIcon.Information)
+                    Messages.ShowMessage(Assistant.GetMessageText(777), MessageBoxIcon.Information)
                 Else
                     Exit Sub
                 End If
             Else
-                Messages.ShowMessage(Settings2.GetMessageText(302), MessageBoxIcon.Exclamation)
+                Messages.ShowMessage(Assistant.GetMessageText(302), MessageBoxIcon.Exclamation)
                 Exit Sub
             End If
             _serialDialog.Visible = False
@@ -122,7 +122,7 @@ Partial Public Class MainForm
             End If
 
             'カーソル座標を変換する 
-            Settings2.MoveCursor()
+            Assistant.MoveCursor()
         Catch ex As Exception
         End Try
     End Sub
@@ -284,12 +284,12 @@ Partial Public Class MainForm
             If Settings.ShortCutKeyEnabled Then
                 'ショートカットキーは最低1つ必要
                 If String.IsNullOrEmpty(Settings.ShortCutKey) AndAlso String.IsNullOrEmpty(Settings.ShortCutLeftClickKey) AndAlso String.IsNullOrEmpty(Settings.ShortCutRightClickKey) Then
-                    Messages.ShowMessage(Settings2.GetMessageText(201), MessageBoxIcon.Exclamation)
+                    Messages.ShowMessage(Assistant.GetMessageText(201), MessageBoxIcon.Exclamation)
                     Exit Sub
                 Else
                     'ショートカットキーを押された時に修飾キーが押されていないと普通にテキストボックスに文字入力が出来なくなるので使用不能
                     If Not String.IsNullOrEmpty(Settings.ShortCutKey) AndAlso Settings.ShortCutKey.IndexOf("[Alt]") = -1 AndAlso Settings.ShortCutKey.IndexOf("[Ctrl]") = -1 AndAlso Settings.ShortCutKey.IndexOf("[Shift]") = -1 Then
-                        Messages.ShowMessage(Settings2.GetMessageText(202), MessageBoxIcon.Error)
+                        Messages.ShowMessage(Assistant.GetMessageText(202), MessageBoxIcon.Error)
                         Exit Sub
                     End If
                 End If
@@ -297,13 +297,13 @@ Partial Public Class MainForm
 
             'カーソルチェック時間
             If String.IsNullOrEmpty(TextBoxCursorCheckTime.Text) Then
-                Messages.ShowMessage(Settings2.GetMessageText(204), MessageBoxIcon.Error)
+                Messages.ShowMessage(Assistant.GetMessageText(204), MessageBoxIcon.Error)
                 Exit Sub
             ElseIf Not IsNumeric(TextBoxCursorCheckTime.Text) Then
-                Messages.ShowMessage(Settings2.GetMessageText(205), MessageBoxIcon.Error)
+                Messages.ShowMessage(Assistant.GetMessageText(205), MessageBoxIcon.Error)
                 Exit Sub
             ElseIf CDbl(TextBoxCursorCheckTime.Text) > Integer.MaxValue OrElse CInt(TextBoxCursorCheckTime.Text) < 1 Then
-                Messages.ShowMessage(Settings2.GetMessageText(205), MessageBoxIcon.Error)
+                Messages.ShowMessage(Assistant.GetMessageText(205), MessageBoxIcon.Error)
                 Exit Sub
             End If
 
@@ -311,7 +311,7 @@ Partial Public Class MainForm
             Settings.CursorCheckTime = CInt(TextBoxCursorCheckTime.Text)
 
             '設定の保存
-            Settings2.CopySettings(Settings, CurrentSettings)
+            Assistant.CopySettings(Settings, CurrentSettings)
 
             If Not ApplySettings(CurrentSettings, True) Then
                 Exit Sub
@@ -326,7 +326,7 @@ Partial Public Class MainForm
     Private Sub CancelAndHide(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonCancel.Click
         Try
             '設定の復元
-            Settings2.CopySettings(CurrentSettings, Settings)
+            Assistant.CopySettings(CurrentSettings, Settings)
 
             '元に戻す
             ApplySettings(CurrentSettings, False)
@@ -369,7 +369,7 @@ Partial Public Class MainForm
             'ダイアログをのモードで開く	
             _serialDialog.ShowDialog(Me)
         Catch ex As Exception
-            Messages.ShowMessage(Settings2.GetMessageText(302), MessageBoxIcon.Error)
+            Messages.ShowMessage(Assistant.GetMessageText(302), MessageBoxIcon.Error)
         Finally
             Me.Visible = True
         End Try

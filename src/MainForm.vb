@@ -21,7 +21,7 @@ Partial Public Class MainForm
     Private Const RowMargin As Integer = 12
 
     Friend Messages As Notifier
-    Friend Settings2 As CursorAssistant
+    Friend Assistant As CursorAssistant
     Friend AppState As CursorAssistant.RuntimeState
     Friend CurrentSettings As CursorAssistant.AppSettings
     Friend Settings As CursorAssistant.AppSettings
@@ -122,7 +122,7 @@ Partial Public Class MainForm
         Try
             ' Messages must exist before the duplicate check, which reports through it.
             Messages = New Notifier(CType(Me, MainForm))
-            Settings2 = New CursorAssistant(CType(Me, MainForm))
+            Assistant = New CursorAssistant(CType(Me, MainForm))
 
             KeyboardHooker1 = New KeyboardHook
 
@@ -137,14 +137,14 @@ Partial Public Class MainForm
 
             ' Both settings objects and the runtime state start from defaults, which stay in place
             ' if the saved settings cannot be read.
-            Settings2.ResetSettings(CurrentSettings)
-            Settings2.ResetSettings(Me.Settings)
-            Settings2.InitializeState(Me.AppState)
+            Assistant.ResetSettings(CurrentSettings)
+            Assistant.ResetSettings(Me.Settings)
+            Assistant.InitializeState(Me.AppState)
 
             ' These callbacks are set before RaiseCompleted is called at the end of loading.
-            Settings2.PointerMoved = AddressOf SetCursorPosition
-            Settings2.Refreshed = AddressOf LoadSerialFromKeyFile
-            Settings2.Completed = AddressOf ValidateSerialAndUnlock
+            Assistant.PointerMoved = AddressOf SetCursorPosition
+            Assistant.Refreshed = AddressOf LoadSerialFromKeyFile
+            Assistant.Completed = AddressOf ValidateSerialAndUnlock
 
             ' Marks loading as in progress; the Finally block clears it even when loading fails.
             _isStarting = True
@@ -177,13 +177,13 @@ Partial Public Class MainForm
             ' If the saved settings cannot be read, a warning is shown and the defaults stay in
             ' CurrentSettings.
             If Not Messages.ReadConfigFile(AppState.SettingsPath, configValues, True) Then
-                Messages.ShowMessage(Settings2.GetMessageText(301), MessageBoxIcon.Warning)
+                Messages.ShowMessage(Assistant.GetMessageText(301), MessageBoxIcon.Warning)
             Else
-                Settings2.CopySettings(Settings2.DeserializeSettings(configValues), CurrentSettings)
+                Assistant.CopySettings(Assistant.DeserializeSettings(configValues), CurrentSettings)
             End If
 
             ' Settings is filled from CurrentSettings, so both hold the same values after loading.
-            Settings2.CopySettings(CurrentSettings, Settings)
+            Assistant.CopySettings(CurrentSettings, Settings)
 
             ' Auto run starts the cursor timer during loading, before the controls are filled.
             If CurrentSettings.AutoRunEnabled Then
@@ -192,10 +192,10 @@ Partial Public Class MainForm
 
             Me.ApplySettings(CurrentSettings, False)
 
-            Settings2.RaiseCompleted()
+            Assistant.RaiseCompleted()
             Exit Try
         Catch ex As Exception
-            Messages.ShowMessage(Settings2.GetMessageText(303), MessageBoxIcon.Error)
+            Messages.ShowMessage(Assistant.GetMessageText(303), MessageBoxIcon.Error)
         Finally
             _isStarting = False
         End Try

@@ -67,16 +67,16 @@ Public Class RunTests
     <Fact>
     Public Sub EachDirectionTurnsTheMovement()
         Dim form As New MainForm With {.Messages = New Notifier(Nothing)}
-        form.Settings2 = New CursorAssistant(form)
-        form.Settings2.InitializeState(form.AppState)
+        form.Assistant = New CursorAssistant(form)
+        form.Assistant.InitializeState(form.AppState)
         form.Messages.SetCoordinates(form.AppState.MinBounds, form.AppState.MaxBounds)
         Dim moved As Point? = Nothing
-        form.Settings2.PointerMoved = Sub(p) moved = p
+        form.Assistant.PointerMoved = Sub(p) moved = p
         Dim moveUp40 = Function(start As Point) As Point?
                            moved = Nothing
                            form.AppState.CursorStartPosition = start
                            Cursor.Position = New Point(start.X, start.Y - 40)
-                           form.Settings2.MoveCursor()
+                           form.Assistant.MoveCursor()
                            Return moved
                        End Function
         ' Direction code, then where 40 px up from (500, 500) takes the cursor.
@@ -92,7 +92,7 @@ Public Class RunTests
         Assert.Equal(New Point(500, 380), moveUp40(New Point(500, 500)))
         form.AppState.CursorStartPosition = Cursor.Position
         moved = Nothing
-        form.Settings2.MoveCursor()
+        form.Assistant.MoveCursor()
         Assert.Null(moved)
     End Sub
 

@@ -66,13 +66,13 @@ Public Class SettingsTests
                                  form.TextBoxCursorCheckTime.Text = checkTime
                                  Return Boxes(AddressOf form.ButtonOK.PerformClick)
                              End Function
-            Assert.Equal({form.Settings2.GetMessageText(204)}, okMessages(""))
-            Assert.Equal({form.Settings2.GetMessageText(205)}, okMessages("0"))
-            Assert.Equal({form.Settings2.GetMessageText(205)}, okMessages("x"))
+            Assert.Equal({form.Assistant.GetMessageText(204)}, okMessages(""))
+            Assert.Equal({form.Assistant.GetMessageText(205)}, okMessages("0"))
+            Assert.Equal({form.Assistant.GetMessageText(205)}, okMessages("x"))
             form.CheckBoxShortCutKeyFlg.Checked = True
-            Assert.Equal({form.Settings2.GetMessageText(201)}, okMessages("3"))
+            Assert.Equal({form.Assistant.GetMessageText(201)}, okMessages("3"))
             PressKey(form.TextBoxShortCutKey, Keys.Q)
-            Assert.Equal({form.Settings2.GetMessageText(202)}, okMessages("3"))
+            Assert.Equal({form.Assistant.GetMessageText(202)}, okMessages("3"))
             Assert.True(form.Visible)
             Assert.False(File.Exists(SettingsPath))
         Finally
