@@ -53,7 +53,7 @@ Partial Public Class MainForm
                 ' are applied after launch.
                 If settings.StartUpEnabled Then
                     If Not Messages.CreateStartupShortcut("") Then
-                        Messages.ShowMessage(Assistant.GetMessageText(MessageBaseId),
+                        Messages.ShowMessage(Assistant.GetMessageText(200),
                                              MessageBoxIcon.Error)
                     End If
                 Else

@@ -73,7 +73,7 @@ Partial Class MainForm
         '
         Me.CheckBoxStartup.AccessibleName = "CheckBox_StartUp"
         Me.CheckBoxStartup.AutoSize = True
-        Me.CheckBoxStartup.Location = New System.Drawing.Point(51, LabelOperationOptionTop)
+        Me.CheckBoxStartup.Location = New System.Drawing.Point(51, CheckBoxStartupTop)
         Me.CheckBoxStartup.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
         Me.CheckBoxStartup.MinimumSize = New System.Drawing.Size(293, 21)
         Me.CheckBoxStartup.Name = "CheckBoxStartup"

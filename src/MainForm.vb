@@ -4,9 +4,8 @@ Option Strict On
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
-    Private Const LabelOperationOptionTop As Integer = 74
-    Private Const RowSpacing As Integer = 50
-    Private Const MessageBaseId As Integer = 200
+    Private Const CheckBoxStartupTop As Integer = 74
+    Private Const LabelOperationOptionTop As Integer = 200
     Private Const CursorCheckTimeLabelTop As Integer = 228
     Private Const CursorCheckTimeBoxTop As Integer = 254
     Private Const CursorFlagTop As Integer = 286
@@ -16,9 +15,6 @@ Partial Public Class MainForm
     Private Const ConvValueTop As Integer = 353
     Private Const NowLabelTop As Integer = 351
     Private Const ButtonRowTop As Integer = 413
-    Private Const ButtonRowTopSmall As Integer = 413
-    Private Const ColumnMargin As Integer = 12
-    Private Const RowMargin As Integer = 12
 
     Friend Messages As Notifier
     Friend Assistant As CursorAssistant
@@ -85,7 +81,7 @@ Partial Public Class MainForm
         Try
             Dim offset As Integer = 124
             If Not expand Then
-                LabelOperationOption.Location = New Point(LabelOperationOption.Location.X, MessageBaseId)
+                LabelOperationOption.Location = New Point(LabelOperationOption.Location.X, LabelOperationOptionTop)
                 LabelCursorCheckTime.Location = New Point(LabelCursorCheckTime.Location.X, CursorCheckTimeLabelTop)
                 TextBoxCursorCheckTime.Location = New Point(TextBoxCursorCheckTime.Location.X, CursorCheckTimeBoxTop)
                 CheckBoxToranzamuCursorFlg.Location = New Point(CheckBoxToranzamuCursorFlg.Location.X, CursorFlagTop)
@@ -94,8 +90,8 @@ Partial Public Class MainForm
                 GroupBoxRadioArrow.Location = New Point(GroupBoxRadioArrow.Location.X, RadioArrowTop)
                 LabelConvValue.Location = New Point(LabelConvValue.Location.X, ConvValueTop)
                 LabelNow.Location = New Point(LabelNow.Location.X, NowLabelTop)
-                ButtonOK.Location = New Point(ButtonOK.Location.X, 413)
-                ButtonCancel.Location = New Point(ButtonCancel.Location.X, 413)
+                ButtonOK.Location = New Point(ButtonOK.Location.X, ButtonRowTop)
+                ButtonCancel.Location = New Point(ButtonCancel.Location.X, ButtonRowTop)
                 ' The short layout pins the window height to the form's minimum height.
                 Size = New Size(Size.Width, MinimumSize.Height)
             ElseIf expand Then
@@ -108,8 +104,8 @@ Partial Public Class MainForm
                 GroupBoxRadioArrow.Location = New Point(GroupBoxRadioArrow.Location.X, RadioArrowTop + offset)
                 LabelConvValue.Location = New Point(LabelConvValue.Location.X, ConvValueTop + offset)
                 LabelNow.Location = New Point(LabelNow.Location.X, NowLabelTop + offset)
-                ButtonOK.Location = New Point(ButtonOK.Location.X, 413 + offset)
-                ButtonCancel.Location = New Point(ButtonCancel.Location.X, 413 + offset)
+                ButtonOK.Location = New Point(ButtonOK.Location.X, ButtonRowTop + offset)
+                ButtonCancel.Location = New Point(ButtonCancel.Location.X, ButtonRowTop + offset)
                 ' The long layout pins the window height to the form's maximum height.
                 Size = New Size(Size.Width, MaximumSize.Height)
             End If
