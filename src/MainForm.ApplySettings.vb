@@ -20,7 +20,7 @@ Partial Public Class MainForm
 
         Dim configValues As New Dictionary(Of String, String)
         Dim keyHooked(1) As Boolean
-        Dim sx As String
+        Dim failedKeys As String
 
         ApplySettings = False
 
@@ -83,7 +83,7 @@ Partial Public Class MainForm
             End If
 
             ' register the left click key
-            sx = ""
+            failedKeys = ""
             If settings.ShortCutKeyEnabled And Not String.IsNullOrEmpty(settings.ShortCutLeftClickKey) Then
                 AppState.LeftClickHotKeyId = 2
                 If Not Messages.RegisterHotKey(AppState.LeftClickHotKeyId, settings.ShortCutLeftClickKey) Then
@@ -93,16 +93,16 @@ Partial Public Class MainForm
                     ' Ctrl variants then fail. The failed variants go into one message.
                     keyHooked(0) = True
                     If Not Messages.RegisterHotKey(AppState.LeftClickAltHotKeyId, settings.ShortCutLeftClickKey & "[Alt]") Then
-                        sx = settings.ShortCutLeftClickKey & "[Alt]" & Environment.NewLine
+                        failedKeys = settings.ShortCutLeftClickKey & "[Alt]" & Environment.NewLine
                     End If
                     If Not Messages.RegisterHotKey(AppState.LeftClickShiftHotKeyId, settings.ShortCutLeftClickKey & "[Shift]") Then
-                        sx = sx & settings.ShortCutLeftClickKey & "[Shift]" & Environment.NewLine
+                        failedKeys = failedKeys & settings.ShortCutLeftClickKey & "[Shift]" & Environment.NewLine
                     End If
                     If Not Messages.RegisterHotKey(AppState.LeftClickCtrlHotKeyId, settings.ShortCutLeftClickKey & "[Ctrl]") Then
-                        sx = sx & settings.ShortCutLeftClickKey & "[Ctrl]" & Environment.NewLine
+                        failedKeys = failedKeys & settings.ShortCutLeftClickKey & "[Ctrl]" & Environment.NewLine
                     End If
-                    If Not String.IsNullOrEmpty(sx) Then
-                        Messages.ShowMessage(Assistant.GetMessageText(203) & Environment.NewLine & sx, MessageBoxIcon.Error)
+                    If Not String.IsNullOrEmpty(failedKeys) Then
+                        Messages.ShowMessage(Assistant.GetMessageText(203) & Environment.NewLine & failedKeys, MessageBoxIcon.Error)
                     End If
                 End If
             Else
@@ -110,7 +110,7 @@ Partial Public Class MainForm
             End If
 
             ' register the right click key
-            sx = ""
+            failedKeys = ""
             If settings.ShortCutKeyEnabled And Not String.IsNullOrEmpty(settings.ShortCutRightClickKey) Then
                 AppState.RightClickHotKeyId = 3
                 If Not Messages.RegisterHotKey(AppState.RightClickHotKeyId, settings.ShortCutRightClickKey) Then
@@ -118,16 +118,16 @@ Partial Public Class MainForm
                 Else
                     keyHooked(1) = True
                     If Not Messages.RegisterHotKey(AppState.RightClickAltHotKeyId, settings.ShortCutRightClickKey & "[Alt]") Then
-                        sx = settings.ShortCutRightClickKey & "[Alt]" & Environment.NewLine
+                        failedKeys = settings.ShortCutRightClickKey & "[Alt]" & Environment.NewLine
                     End If
                     If Not Messages.RegisterHotKey(AppState.RightClickShiftHotKeyId, settings.ShortCutRightClickKey & "[Shift]") Then
-                        sx = sx & settings.ShortCutRightClickKey & "[Shift]" & Environment.NewLine
+                        failedKeys = failedKeys & settings.ShortCutRightClickKey & "[Shift]" & Environment.NewLine
                     End If
                     If Not Messages.RegisterHotKey(AppState.RightClickCtrlHotKeyId, settings.ShortCutRightClickKey & "[Ctrl]") Then
-                        sx = sx & settings.ShortCutRightClickKey & "[Ctrl]" & Environment.NewLine
+                        failedKeys = failedKeys & settings.ShortCutRightClickKey & "[Ctrl]" & Environment.NewLine
                     End If
-                    If Not String.IsNullOrEmpty(sx) Then
-                        Messages.ShowMessage(Assistant.GetMessageText(203) & Environment.NewLine & sx, MessageBoxIcon.Error)
+                    If Not String.IsNullOrEmpty(failedKeys) Then
+                        Messages.ShowMessage(Assistant.GetMessageText(203) & Environment.NewLine & failedKeys, MessageBoxIcon.Error)
                     End If
                 End If
             Else

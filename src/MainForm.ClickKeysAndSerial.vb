@@ -7,19 +7,19 @@ Partial Public Class MainForm
 
         'キーがプレスされたときの処理
 
-        Dim lRetu(0) As SettingConverter.InputRecord
+        Dim inputs(0) As SettingConverter.InputRecord
         Dim ret As Integer = 0
         Try
             ' CheckShortCutKey returns 1 or 3 on press for left or right; 2 and 4 are the release
             ' codes handled in HandleButtonReleased.
             ret = CheckShortCutKey(Me.AppState, keyCode, True)
             If ret > 0 Then
-                ReDim lRetu(0)
-                lRetu(0).type = 0
-                lRetu(0).I.m.dx = 0
-                lRetu(0).I.m.dy = 0
-                lRetu(0).I.m.mouseData = 0
-                lRetu(0).I.m.time = 0
+                ReDim inputs(0)
+                inputs(0).type = 0
+                inputs(0).I.m.dx = 0
+                inputs(0).I.m.dy = 0
+                inputs(0).I.m.mouseData = 0
+                inputs(0).I.m.time = 0
                 Select Case ret
                     Case 1
                         ' Holding the key can raise KeyDown repeatedly. This check sends only one
@@ -30,12 +30,12 @@ Partial Public Class MainForm
 
                         ' Type 0 with dwFlags 2 is the Win32 mouse input for left-button-down; dx
                         ' and dy stay 0 so the cursor does not move.
-                        lRetu(0).I.m.dwFlags = 2
-                        lRetu(0).I.m.dwExtraInfo = SettingConverter.GetMessageExtraInfo()
+                        inputs(0).I.m.dwFlags = 2
+                        inputs(0).I.m.dwExtraInfo = SettingConverter.GetMessageExtraInfo()
 
                         Me.AppState.LeftButtonDown = True
 
-                        SettingConverter.SendInput(lRetu.Length, lRetu, Marshal.SizeOf(GetType(SettingConverter.InputRecord)))
+                        SettingConverter.SendInput(inputs.Length, inputs, Marshal.SizeOf(GetType(SettingConverter.InputRecord)))
 
                     Case 3
                         If Me.AppState.RightButtonDown = True Then
@@ -43,12 +43,12 @@ Partial Public Class MainForm
                         End If
 
                         ' dwFlags 8 is right-button-down.
-                        lRetu(0).I.m.dwFlags = 8
-                        lRetu(0).I.m.dwExtraInfo = SettingConverter.GetMessageExtraInfo()
+                        inputs(0).I.m.dwFlags = 8
+                        inputs(0).I.m.dwExtraInfo = SettingConverter.GetMessageExtraInfo()
 
                         Me.AppState.RightButtonDown = True
 
-                        SettingConverter.SendInput(lRetu.Length, lRetu, Marshal.SizeOf(GetType(SettingConverter.InputRecord)))
+                        SettingConverter.SendInput(inputs.Length, inputs, Marshal.SizeOf(GetType(SettingConverter.InputRecord)))
 
 
                 End Select
@@ -67,17 +67,17 @@ Partial Public Class MainForm
 
         'キーがリリースされたときの処理
 
-        Dim lRetu(0) As SettingConverter.InputRecord
+        Dim inputs(0) As SettingConverter.InputRecord
         Dim ret As Integer = 0
         Try
             ret = CheckShortCutKey(Me.AppState, keyCode, False)
             If ret > 0 Then
-                ReDim lRetu(0)
-                lRetu(0).type = 0
-                lRetu(0).I.m.dx = 0
-                lRetu(0).I.m.dy = 0
-                lRetu(0).I.m.mouseData = 0
-                lRetu(0).I.m.time = 0
+                ReDim inputs(0)
+                inputs(0).type = 0
+                inputs(0).I.m.dx = 0
+                inputs(0).I.m.dy = 0
+                inputs(0).I.m.mouseData = 0
+                inputs(0).I.m.time = 0
                 Select Case ret
                     Case 2
                         ' An up event is sent only when a matching down was sent, so a key release
@@ -87,12 +87,12 @@ Partial Public Class MainForm
                         End If
 
                         ' dwFlags 4 is left-button-up.
-                        lRetu(0).I.m.dwFlags = 4
-                        lRetu(0).I.m.dwExtraInfo = SettingConverter.GetMessageExtraInfo()
+                        inputs(0).I.m.dwFlags = 4
+                        inputs(0).I.m.dwExtraInfo = SettingConverter.GetMessageExtraInfo()
 
                         Me.AppState.LeftButtonDown = False
 
-                        SettingConverter.SendInput(lRetu.Length, lRetu, Marshal.SizeOf(GetType(SettingConverter.InputRecord)))
+                        SettingConverter.SendInput(inputs.Length, inputs, Marshal.SizeOf(GetType(SettingConverter.InputRecord)))
 
 
                     Case 4
@@ -101,12 +101,12 @@ Partial Public Class MainForm
                         End If
 
                         ' dwFlags 16 is right-button-up.
-                        lRetu(0).I.m.dwFlags = 16
-                        lRetu(0).I.m.dwExtraInfo = SettingConverter.GetMessageExtraInfo()
+                        inputs(0).I.m.dwFlags = 16
+                        inputs(0).I.m.dwExtraInfo = SettingConverter.GetMessageExtraInfo()
 
                         Me.AppState.RightButtonDown = False
 
-                        SettingConverter.SendInput(lRetu.Length, lRetu, Marshal.SizeOf(GetType(SettingConverter.InputRecord)))
+                        SettingConverter.SendInput(inputs.Length, inputs, Marshal.SizeOf(GetType(SettingConverter.InputRecord)))
 
                 End Select
 
