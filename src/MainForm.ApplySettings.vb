@@ -3,10 +3,6 @@ Imports System.IO
 Partial Public Class MainForm
     Inherits Form
 
-#Region "Global variables"
-
-#End Region
-
 #Region "Methods"
 
     ''' <summary>

@@ -119,7 +119,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub OnFormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub CleanUpOnClose(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
 
 
         Try

@@ -117,8 +117,8 @@ Partial Public Class MainForm
         Dim configValues As New Dictionary(Of String, String)
         Try
             ' Messages must exist before the duplicate check, which reports through it.
-            Messages = New Notifier(CType(Me, MainForm))
-            Assistant = New CursorAssistant(CType(Me, MainForm))
+            Messages = New Notifier(Me)
+            Assistant = New CursorAssistant(Me)
 
             KeyboardHooker1 = New KeyboardHook
 
